@@ -68,6 +68,73 @@ Public Class Form1
 #Region "Methoden"
 
     ''' <summary>
+    ''' Ermittelt Melnelia-Programmverzeichnis, -Version und -Datenverzeichnis und liest die Kunden ein
+    ''' </summary>
+    Private Sub GetMelneliaDir()
+
+        Dim MelneliaFileVersionInfo As FileVersionInfo
+        Dim Melnelia_XML As Xml.XmlDocument
+
+        ComboBox_Kunde.Items.Clear()
+        ListBox_Auswahl.Items.Clear()
+        Kundenliste = ""
+
+        ' Ist melnelia.exe nicht im eingestellten Verzeichnis, wird sie auf den Laufwerken gesucht.
+        ' SearchMelnelia hinterlässt den vollständigen Pfad der Datei oder "".
+        MelneliaDir = SimpleXML.ReadElementValue(Settings_XML, "Settings/MelneliaDir")
+        If Not IO.File.Exists(MelneliaDir & "\melnelia.exe") Then
+            SearchMelnelia.ShowDialog()
+            If MelneliaDir <> "" Then
+                MelneliaDir = Path.GetDirectoryName(MelneliaDir)
+                SimpleXML.SetElementValue(Settings_XML, MelneliaDir, "Settings/MelneliaDir")
+                SimpleXML.SaveDocument(Settings_XML, SettingsPath & "\Settings.xml")
+            End If
+        End If
+
+        If IO.File.Exists(MelneliaDir & "\melnelia.exe") Then
+
+            ' Die Version bestimmt das Format der LOG-Dateien
+            MelneliaFileVersionInfo = FileVersionInfo.GetVersionInfo(MelneliaDir & "\melnelia.exe")
+            MelneliaVersion = MelneliaFileVersionInfo.FileVersion
+            MelneliaVersion_MajorPart = MelneliaFileVersionInfo.FileMajorPart
+            MelneliaVersion_MinorPart = MelneliaFileVersionInfo.FileMinorPart
+
+            ' Datenverzeichnis aus Melnelias eigenen Einstellungen oder aus den Einstellungen von CalbeRo
+            Melnelia_XML_Path = MelneliaDir & "\Melnelia.xml"
+            If SimpleXML.ReadElementValue(Settings_XML, "Settings/MelneliaDataDir_Auto") = "False" Then
+                MelneliaDataDir = SimpleXML.ReadElementValue(Settings_XML, "Settings/MelneliaDataDir")
+            Else
+                Melnelia_XML = SimpleXML.LoadDocument(Melnelia_XML_Path)
+                MelneliaDataDir = ""
+                If Melnelia_XML IsNot Nothing Then MelneliaDataDir = SimpleXML.ReadElementValue(Melnelia_XML, "Melnelia/DataDir")
+            End If
+
+            ' Kunden einlesen
+            ComboBox_Kunde.Items.Add("Eigene_Daten")
+            If Directory.Exists(MelneliaDataDir & "\Infosol") Then
+                For Each KundenDirectory As String In Directory.GetDirectories(MelneliaDataDir & "\Infosol")
+                    ComboBox_Kunde.Items.Add(Path.GetFileName(KundenDirectory))
+                    Kundenliste &= Path.GetFileName(KundenDirectory) & vbNewLine
+                Next
+            End If
+
+            ' Form1_Shown sperrt beide während der Updatesuche
+            ComboBox_Kunde.Enabled = True
+            ListBox_Auswahl.Enabled = True
+
+        Else
+            MelneliaVersion = ""
+            MelneliaVersion_MajorPart = 0
+            MelneliaVersion_MinorPart = 0
+            ToolStripStatusLabel1.Text = "Melnelia wurde nicht gefunden."
+        End If
+
+        Write_DebugLog()
+
+    End Sub
+
+
+    ''' <summary>
     ''' Sucht die LOG-Dateien zum gewählten Kunden
     ''' </summary>
     ''' <param name="Kunde">Name des Kunden oder "Eigene_Daten"</param>
@@ -138,7 +205,7 @@ Public Class Form1
                         ' An unreadable directory is skipped; the other directories are still
                         ' listed.
                         For Each AllLogFiles In Directory.GetFiles(LogDirectoriesCurrent, "Y*.log", SearchOption.TopDirectoryOnly)
-                            LogFile = AllLogFiles.Substring(AllLogFiles.LastIndexOf("\") + 1) & "   (" & GetMonthYear(AllLogFiles.Substring(AllLogFiles.LastIndexOf("\") + 1)) & ")"
+                            LogFile = IO.Path.GetFileName(AllLogFiles) & "   (" & GetMonthYear(IO.Path.GetFileName(AllLogFiles)) & ")"
                             ' The same file name in several log directories is listed once.
                             ' MakeZIP_bis_V2_5 then copies it from every directory that holds it.
                             If Not ListBox_Auswahl.Items.Contains(LogFile) Then ListBox_Auswahl.Items.Add(LogFile)
@@ -188,7 +255,7 @@ Public Class Form1
                         ' The character after the leading "D" starts the "yyyy-mm" part. Parsing
                         ' those 7 characters gives the first day of that month, so all files of
                         ' one month map to the same value.
-                        LogMonthCurrent = DateTime.Parse(LogFileCurrent.Substring(LogFileCurrent.LastIndexOf("\") + 1).Substring(1, 7))   '"****-**"
+                        LogMonthCurrent = DateTime.Parse(IO.Path.GetFileName(LogFileCurrent).Substring(1, 7))   '"****-**"
                         ' Several files can belong to one month; only one entry per month is kept.
                         If Not LogMonthList.Contains(LogMonthCurrent) Then LogMonthList.Add(LogMonthCurrent)
 
@@ -307,10 +374,9 @@ Public Class Form1
             Cursor = Cursors.WaitCursor
 
             ' ZIP-Datei festlegen und ungültige Zeichen entfernen
-            ZipFilePath = SettingsPath & "\MelneliaLog_" & ComboBox_Kunde.Text & ".zip"
+            ZipFilePath = SettingsPath & "\MelneliaLog_" & ComboBox_Kunde.Text.Replace("/", "") & ".zip"
             ' The customer name becomes part of the file name, so "/" and quote characters are
             ' removed from it.
-            If ZipFilePath.Contains("/") = True Then ZipFilePath = ZipFilePath.Replace("/", "")
             If ZipFilePath.Contains("""") = True Then ZipFilePath = ZipFilePath.Replace("""", "")
 
             ' Temporäres Kopierverzeichnis anlegen und eventuell vorhandene Dateien löschen.
@@ -326,7 +392,7 @@ Public Class Form1
             For Each LogDirectoriesCurrent In LogDirectoriesList
                 ' File.Copy does not create directories, so each log directory is mirrored by its
                 ' last name segment before copying. This also creates LogFiles itself.
-                Directory.CreateDirectory(SettingsPath & "\LogFiles\" & LogDirectoriesCurrent.Substring(LogDirectoriesCurrent.LastIndexOf("\") + 1))
+                Directory.CreateDirectory(SettingsPath & "\LogFiles\" & IO.Path.GetFileName(LogDirectoriesCurrent))
             Next
 
             ' Kopiere setup.xml in das temporäre Verzeichnis
@@ -371,7 +437,7 @@ Public Class Form1
                 For Each LogDirectoriesCurrent In LogDirectoriesList
                     If IO.File.Exists(LogDirectoriesCurrent & "\" & UserSelection) Then
                         ' Kopiere die Log-Datei
-                        IO.File.Copy(LogDirectoriesCurrent & "\" & UserSelection, SettingsPath & "\LogFiles\" & LogDirectoriesCurrent.Substring(LogDirectoriesCurrent.LastIndexOf("\") + 1) & "\" & UserSelection, True)
+                        IO.File.Copy(LogDirectoriesCurrent & "\" & UserSelection, SettingsPath & "\LogFiles\" & IO.Path.GetFileName(LogDirectoriesCurrent) & "\" & UserSelection, True)
                     End If
                 Next
             Next
@@ -380,7 +446,7 @@ Public Class Form1
             For Each LogFile In LogDirectoriesList
                 ' Mirrored directories that received no selected file are removed so the ZIP
                 ' contains only directories with data.
-                If My.Computer.FileSystem.GetFiles(SettingsPath & "\LogFiles\" & LogFile.Substring(LogFile.LastIndexOf("\") + 1)).Count = 0 Then Directory.Delete(SettingsPath & "\LogFiles\" & LogFile.Substring(LogFile.LastIndexOf("\") + 1), True)
+                If My.Computer.FileSystem.GetFiles(SettingsPath & "\LogFiles\" & IO.Path.GetFileName(LogFile)).Count = 0 Then Directory.Delete(SettingsPath & "\LogFiles\" & IO.Path.GetFileName(LogFile), True)
             Next
 
             ' kopiertes Verzeichnis als ZIP-Datei zippen
@@ -427,8 +493,7 @@ Public Class Form1
             Cursor = Cursors.WaitCursor
 
             ' ZIP-Datei festlegen und ungültige Zeichen entfernen
-            ZipFilePath = SettingsPath & "\MelneliaLog_" & ComboBox_Kunde.Text & ".zip"
-            If ZipFilePath.Contains("/") = True Then ZipFilePath = ZipFilePath.Replace("/", "")
+            ZipFilePath = SettingsPath & "\MelneliaLog_" & ComboBox_Kunde.Text.Replace("/", "") & ".zip"
             If ZipFilePath.Contains("""") = True Then ZipFilePath = ZipFilePath.Replace("""", "")
 
             ' Temporäres Kopierverzeichnis anlegen und eventuell vorhandene Dateien löschen.
@@ -487,7 +552,7 @@ Public Class Form1
                 For Each LogFileCurrent In Directory.GetFiles(KundenDir & "\LogX\" & Year, "D" & Year & "-" & Month & "*.log", SearchOption.TopDirectoryOnly)
                     If IO.File.Exists(LogFileCurrent) Then
                         ' Kopiere die Log-Datei
-                        IO.File.Copy(LogFileCurrent, SettingsPath & "\LogFiles\LogX\" & Year & "\" & LogFileCurrent.Substring(LogFileCurrent.LastIndexOf("\") + 1), True)
+                        IO.File.Copy(LogFileCurrent, SettingsPath & "\LogFiles\LogX\" & Year & "\" & IO.Path.GetFileName(LogFileCurrent), True)
                     End If
                 Next
 
@@ -623,7 +688,7 @@ Public Class Form1
             Marshal.StructureToPtr(fileDesc, pointer, False)
             ' Descriptors lie back to back, one struct size apart, as MAPI reads them as an array
             ' of fileCount entries.
-            pointer = New IntPtr(pointer.ToInt32 + size)
+            pointer = New IntPtr(pointer.ToInt64 + size)
         Next
 
         fileCount = Mail_Attachments.Count
@@ -659,7 +724,7 @@ Public Class Form1
 
         Dim size As Integer
         Dim size_file As Integer
-        Dim pointer As Integer
+        Dim pointer As IntPtr
         Dim counter As Integer
 
         size = Marshal.SizeOf(GetType(MapiRecipDesc))
@@ -707,6 +772,25 @@ Public Class Form1
 
 
 #Region "Form Events"
+
+    ''' <summary>
+    ''' Legt die Programmpfade fest und liest die Einstellungen
+    ''' </summary>
+    Private Sub Form1_Load(sender As Object, e As EventArgs)
+
+        ' Einstellungsverzeichnis im Anwendungsdaten-Ordner des Benutzers anlegen
+        SettingsPath = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\CalbeRo"
+        If Not Directory.Exists(SettingsPath) Then Directory.CreateDirectory(SettingsPath)
+        DesktopPath = My.Computer.FileSystem.SpecialDirectories.Desktop
+
+        ' Einstellungen laden oder neu anlegen
+        Settings_XML = SimpleXML.LoadDocument(SettingsPath & "\Settings.xml")
+        If Settings_XML Is Nothing Then Settings_XML = SimpleXML.NewDocument("Settings")
+        CheckForUpdatesOnStartup = (SimpleXML.ReadElementValue(Settings_XML, "Settings/CheckForUpdatesOnStartup") = "True")
+
+        ToolStripStatusLabel1.Text = ""
+
+    End Sub
 
     ''' <summary>
     ''' Controls are locked during the update check, and DoEvents shows the status text before the

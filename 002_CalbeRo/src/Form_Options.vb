@@ -9,6 +9,29 @@ Public Class Form_Options
         AddHandler OK_Button.Click, AddressOf OK_Button_Click
     End Sub
 
+    Private Sub Form_Options_Load(sender As Object, e As EventArgs)
+        TextBox_MelneliaDir.Text = MelneliaDir
+        TextBox_MelneliaDataDir.Text = MelneliaDataDir
+        ' Ein fehlender Eintrag bedeutet automatische Ermittlung.
+        MelneliaDataDir_Auto = (SimpleXML.ReadElementValue(Settings_XML, "Settings/MelneliaDataDir_Auto") <> "False")
+        CheckBox_MelneliaDataDir_Auto.Checked = MelneliaDataDir_Auto
+        CheckBox_Updatecheck.Checked = CheckForUpdatesOnStartup
+        MelneliaDirChanged = False
+    End Sub
+
+    Private Sub OK_Button_Click(sender As Object, e As EventArgs)
+        ' Form1 liest die Verzeichnisse nur neu ein, wenn sich eines davon geändert hat.
+        MelneliaDirChanged = TextBox_MelneliaDir.Text <> MelneliaDir Or TextBox_MelneliaDataDir.Text <> MelneliaDataDir Or CheckBox_MelneliaDataDir_Auto.Checked <> MelneliaDataDir_Auto
+        SimpleXML.SetElementValue(Settings_XML, TextBox_MelneliaDir.Text, "Settings/MelneliaDir")
+        SimpleXML.SetElementValue(Settings_XML, TextBox_MelneliaDataDir.Text, "Settings/MelneliaDataDir")
+        SimpleXML.SetElementValue(Settings_XML, CheckBox_MelneliaDataDir_Auto.Checked.ToString, "Settings/MelneliaDataDir_Auto")
+        SimpleXML.SetElementValue(Settings_XML, CheckBox_Updatecheck.Checked.ToString, "Settings/CheckForUpdatesOnStartup")
+        SimpleXML.SaveDocument(Settings_XML, SettingsPath & "\Settings.xml")
+        CheckForUpdatesOnStartup = CheckBox_Updatecheck.Checked
+        Me.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.Close()
+    End Sub
+
     Private Sub Cancel_Button_Click(sender As System.Object, e As System.EventArgs) Handles Cancel_Button.Click
         Me.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Close()
@@ -34,7 +57,7 @@ Public Class Form_Options
         If IO.File.Exists(OpenFileDialog1.FileName) Then
             ' Keeps only the folder part, e.g. "C:\Tools\Melnelia\melnelia.exe" gives
             ' "C:\Tools\Melnelia".
-            TextBox_MelneliaDir.Text = OpenFileDialog1.FileName.Substring(0, OpenFileDialog1.FileName.LastIndexOf("\"))
+            TextBox_MelneliaDir.Text = IO.Path.GetDirectoryName(OpenFileDialog1.FileName)
         End If
     End Sub
 

@@ -111,13 +111,14 @@ Public Class Form_UpdateDownload
             End If
             s.Write(data, 0, BytesRead)
         Loop
-        Me.DialogResult = Windows.Forms.DialogResult.OK
 
     End If
 Download_Ende:
     If s IsNot Nothing Then s.Close()
     If response IsNot Nothing Then response.Close()
     UpdateDaten_downloaden_Beendet = True
+    ' Set only now: Mono raises the closing events in this thread, and FormClosing waits for the download's end.
+    If Cancel_UpdateDownload = False Then Me.DialogResult = Windows.Forms.DialogResult.OK
     Try
       Me.Invoke(New Form_Close_Delegate(AddressOf Form_Close))
     Catch ex As Exception

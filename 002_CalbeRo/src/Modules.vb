@@ -49,6 +49,36 @@ Module Modules
     End Sub
 
     ''' <summary>
+    ''' Sucht auf dem Update-Server nach einer neuen CalbeRo-Version und installiert sie auf Wunsch.
+    ''' Beim Programmstart (Silent) wird nur eine neue Version gemeldet.
+    ''' </summary>
+    Public Sub Updatecheck(Silent As Boolean)
+        Dim UpdateURL As String = SimpleXML.ReadElementValue(Settings_XML, "Settings/UpdateURL")
+        If UpdateURL = "" Then UpdateURL = "http://download.vendor.example/CalbeRo/Update.xml"
+
+        Dim Update_XML As Xml.XmlDocument = SimpleXML.LoadDocument(UpdateURL)
+        If Update_XML Is Nothing Then
+            If Not Silent Then MsgBox("Der Update-Server konnte nicht erreicht werden. Bitte prüfen Sie Ihre Internetverbindung.", MsgBoxStyle.Exclamation, Form1.Text)
+            Exit Sub
+        End If
+
+        Dim NewVersion As Version = Nothing
+        If Not Version.TryParse(SimpleXML.ReadElementValue(Update_XML, "CalbeRo/Version"), NewVersion) OrElse NewVersion <= My.Application.Info.Version Then
+            If Not Silent Then MsgBox("Sie verwenden bereits die aktuelle Version von CalbeRo.", MsgBoxStyle.Information, Form1.Text)
+            Exit Sub
+        End If
+
+        If MsgBox("Eine neue Version von CalbeRo (" & NewVersion.ToString & ") ist verfügbar." & vbNewLine & vbNewLine & "Möchten Sie das Update jetzt herunterladen und installieren?", MsgBoxStyle.YesNo Or MsgBoxStyle.Question, Form1.Text) = MsgBoxResult.Yes Then
+            Form_UpdateDownload.SetupURL = SimpleXML.ReadElementValue(Update_XML, "CalbeRo/SetupURL")
+            If Form_UpdateDownload.ShowDialog() = DialogResult.OK Then
+                ' Das Setup ersetzt das laufende Programm, deshalb wird CalbeRo beendet.
+                Process.Start(TempSetupFile)
+                End
+            End If
+        End If
+    End Sub
+
+    ''' <summary>
     ''' ErrorObject takes precedence over ErrorString. With neither given, nothing is shown or
     ''' logged. A string-only error has an empty stack trace.
     ''' </summary>

@@ -57,9 +57,9 @@ Public Class SearchMelnelia
                 If CancelFindFile = True Then Return ""
                 Try
                     Dim MyFileInfo As New FileInfo(FundDirectory)
-                    ' FileName is compared with the lowercased path, so it must be passed in
+                    ' FileName is compared with the lowercased file name, so it must be passed in
                     ' lowercase.
-                    If MyFileInfo.FullName.ToLower.EndsWith("\" & FileName) Then Return MyFileInfo.FullName
+                    If IO.Path.GetFileName(MyFileInfo.FullName).ToLower = FileName Then Return MyFileInfo.FullName
                 Catch ex As Exception
                 End Try
             Next

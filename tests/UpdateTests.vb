@@ -1,0 +1,114 @@
+Imports System.Net.Sockets
+Imports CalbeRo
+
+''' <summary>
+''' Runs against the update server stand-in: python3's static HTTP server on a free loopback port,
+''' serving an update file and the stand-in setup.
+''' </summary>
+Public Class UpdateTests
+    Implements IDisposable
+
+    Private ReadOnly Served As String = Path.Combine(Path.GetTempPath(), "CalbeRoServer-" & Guid.NewGuid().ToString("N"))
+    Private ReadOnly Port As Integer = FreePort()
+    Private ReadOnly Server As Process
+    Private ReadOnly ServerLog As New Text.StringBuilder
+
+    Sub New()
+        Directory.CreateDirectory(Served)
+        File.Copy(TestRun.Repository("stubs/update-server/CalbeRo-Setup.exe"), Served & "/CalbeRo-Setup.exe")
+        Server = Process.Start(New ProcessStartInfo("python3", "-m http.server " & Port & " --bind 127.0.0.1 --directory " & Served) With {.UseShellExecute = False, .RedirectStandardOutput = True, .RedirectStandardError = True})
+        AddHandler Server.ErrorDataReceived, Sub(sender, e)
+                                                 SyncLock ServerLog
+                                                     ServerLog.AppendLine(e.Data)
+                                                 End SyncLock
+                                             End Sub
+        Server.BeginOutputReadLine()
+        Server.BeginErrorReadLine()
+        Dim Waited As Integer = 0
+        While Not Listening(Port)
+            Assert.True(Waited < 10000, "The update server stand-in did not start.")
+            Threading.Thread.Sleep(100) : Waited += 100
+        End While
+    End Sub
+
+    Private Shared Function FreePort() As Integer
+        Dim Listener As New TcpListener(Net.IPAddress.Loopback, 0)
+        Listener.Start()
+        FreePort = CType(Listener.LocalEndpoint, Net.IPEndPoint).Port
+        Listener.Stop()
+    End Function
+
+    Private Shared Function Listening(Port As Integer) As Boolean
+        Try
+            Using Client As New TcpClient("127.0.0.1", Port)
+                Return True
+            End Using
+        Catch ex As SocketException
+            Return False
+        End Try
+    End Function
+
+    Private Function Url(Name As String) As String
+        Return "http://127.0.0.1:" & Port & "/" & Name
+    End Function
+
+    Private Sub ServeUpdate(Version As String)
+        File.WriteAllText(Served & "/Update.xml", "<CalbeRo><Version>" & Version & "</Version><SetupURL>" & Url("CalbeRo-Setup.exe") & "</SetupURL></CalbeRo>")
+    End Sub
+
+    ''' <summary>Starts CalbeRo with the update check at start pointed at UpdateURL.</summary>
+    Private Shared Sub StartWithUpdatecheck(Run As TestRun, UpdateURL As String)
+        Run.LayOutMelnelia("2.6.0.0")
+        Run.Setting("CheckForUpdatesOnStartup", "True")
+        Run.Setting("UpdateURL", UpdateURL)
+        TempSetupFile = ""
+        Run.Start()
+    End Sub
+
+    <Fact>
+    Public Sub Download_SavesTheServedSetupByteForByte()
+        Dim Download As New Form_UpdateDownload With {.SetupURL = Url("CalbeRo-Setup.exe")}
+
+        Assert.Equal(DialogResult.OK, Download.ShowDialog())
+        Assert.Equal(File.ReadAllBytes(Served & "/CalbeRo-Setup.exe"), File.ReadAllBytes(TempSetupFile))
+    End Sub
+
+    <Fact>
+    Public Sub Updatecheck_AtStart_AsksOnlyForANewerVersion()
+        ServeUpdate(GetType(Form1).Assembly.GetName().Version.ToString())
+        Using Run As New TestRun
+            StartWithUpdatecheck(Run, Url("Update.xml"))
+
+            Assert.Empty(Run.Dialogs)
+            Assert.Equal("", TempSetupFile)
+            Assert.True(Run.Main.ComboBox_Kunde.Enabled)
+            SyncLock ServerLog
+                Assert.Contains("GET /Update.xml", ServerLog.ToString())
+            End SyncLock
+        End Using
+
+        ' No server to reach
+        Using Run As New TestRun
+            StartWithUpdatecheck(Run, "http://127.0.0.1:" & FreePort() & "/Update.xml")
+
+            Assert.Empty(Run.Dialogs)
+            Assert.Equal("", TempSetupFile)
+        End Using
+
+        ' A newer version is offered; "Nein" downloads nothing.
+        ServeUpdate("99.0.0.0")
+        Using Run As New TestRun
+            StartWithUpdatecheck(Run, Url("Update.xml"))
+
+            Assert.Contains("(99.0.0.0)", Assert.Single(Run.Dialogs))
+            Assert.Equal("", TempSetupFile)
+        End Using
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Server.Kill()
+        Server.WaitForExit()
+        Directory.Delete(Served, True)
+    End Sub
+
+End Class
