@@ -48,6 +48,17 @@ Public Class UpdateTests
         End Try
     End Function
 
+    ''' <summary>Whether the server logged the request; it logs from its own process, so this waits a little.</summary>
+    Private Function Requested(Request As String) As Boolean
+        For Waited As Integer = 0 To 5000 Step 50
+            SyncLock ServerLog
+                If ServerLog.ToString().Contains(Request) Then Return True
+            End SyncLock
+            Threading.Thread.Sleep(50)
+        Next
+        Return False
+    End Function
+
     Private Function Url(Name As String) As String
         Return "http://127.0.0.1:" & Port & "/" & Name
     End Function
@@ -82,9 +93,7 @@ Public Class UpdateTests
             Assert.Empty(Run.Dialogs)
             Assert.Equal("", TempSetupFile)
             Assert.True(Run.Main.ComboBox_Kunde.Enabled)
-            SyncLock ServerLog
-                Assert.Contains("GET /Update.xml", ServerLog.ToString())
-            End SyncLock
+            Assert.True(Requested("GET /Update.xml"))
         End Using
 
         ' No server to reach
