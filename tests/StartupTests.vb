@@ -13,6 +13,7 @@ Public Class StartupTests
             Assert.Equal(Run.DataDir, MelneliaDataDir)
             Assert.Equal({"Eigene_Daten", "Kunde_A", "Kunde_B"}, Run.Main.ComboBox_Kunde.Items.Cast(Of String).OrderBy(Function(Kunde) Kunde))
             Assert.Equal(0, Run.Main.ListBox_Auswahl.Items.Count)
+            Assert.False(Run.Main.Button_Mail.Enabled OrElse Run.Main.Button_Zip.Enabled)
             Assert.Contains("Kunde_B", File.ReadAllText(Run.Folder & "/config/CalbeRo/DebugLog.txt"))
             Assert.Empty(Run.Dialogs)
         End Using

@@ -1,4 +1,5 @@
 Imports System.Net.Sockets
+Imports System.Reflection
 Imports CalbeRo
 
 ''' <summary>
@@ -85,6 +86,43 @@ Public Class UpdateTests
     End Sub
 
     <Fact>
+    Public Sub CancelDuringDownload_ClosesTheDialogWithCancel()
+        ' A server of the test's own sends 400 KB in 4 KB steps every 0.2 s, so "Abbrechen" comes mid-download.
+        Dim Slow As New TcpListener(Net.IPAddress.Loopback, 0)
+        Slow.Start()
+        Dim Sender As New Threading.Thread(Sub()
+                                               Try
+                                                   Using Client As TcpClient = Slow.AcceptTcpClient(), Stream As NetworkStream = Client.GetStream()
+                                                       Dim Header As Byte() = Text.Encoding.ASCII.GetBytes("HTTP/1.0 200 OK" & vbCrLf & "Content-Length: 409600" & vbCrLf & vbCrLf)
+                                                       Stream.Write(Header, 0, Header.Length)
+                                                       For Part As Integer = 1 To 100
+                                                           Stream.Write(New Byte(4095) {}, 0, 4096)
+                                                           Threading.Thread.Sleep(200)
+                                                       Next
+                                                   End Using
+                                               Catch ex As IOException
+                                               End Try
+                                           End Sub) With {.IsBackground = True}
+        Sender.Start()
+        Dim Download As New Form_UpdateDownload With {.SetupURL = "http://127.0.0.1:" & CType(Slow.LocalEndpoint, Net.IPEndPoint).Port & "/CalbeRo-Setup.exe"}
+        Dim Press As New Timer With {.Interval = 50}
+        AddHandler Press.Tick, Sub()
+                                   If Download.ProgressBar1.Value = 0 Then Exit Sub
+                                   Press.Stop()
+                                   Download.Cancel_Button.PerformClick()
+                               End Sub
+        ' Should the dialog hang, this ends the wait it hangs in, so the test fails instead of hanging.
+        Dim Watchdog As New Threading.Timer(Sub() GetType(Form_UpdateDownload).GetField("UpdateDaten_downloaden_Beendet", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(Download, True), Nothing, 15000, Threading.Timeout.Infinite)
+        Dim Took As Stopwatch = Stopwatch.StartNew()
+        Press.Start()
+
+        Assert.Equal(DialogResult.Cancel, Download.ShowDialog())
+        Assert.True(Took.ElapsedMilliseconds < 10000, "Abbrechen hung for " & Took.ElapsedMilliseconds & " ms.")
+        Watchdog.Dispose()
+        Slow.Stop()
+    End Sub
+
+    <Fact>
     Public Sub Updatecheck_AtStart_AsksOnlyForANewerVersion()
         ServeUpdate(GetType(Form1).Assembly.GetName().Version.ToString())
         Using Run As New TestRun
@@ -93,6 +131,7 @@ Public Class UpdateTests
             Assert.Empty(Run.Dialogs)
             Assert.Equal("", TempSetupFile)
             Assert.True(Run.Main.ComboBox_Kunde.Enabled)
+            Assert.Equal("", Run.Main.ToolStripStatusLabel1.Text)
             Assert.True(Requested("GET /Update.xml"))
         End Using
 

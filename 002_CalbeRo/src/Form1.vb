@@ -78,6 +78,7 @@ Public Class Form1
         ComboBox_Kunde.Items.Clear()
         ListBox_Auswahl.Items.Clear()
         Kundenliste = ""
+        ToolStripStatusLabel1.Text = ""
 
         ' Ist melnelia.exe nicht im eingestellten Verzeichnis, wird sie auf den Laufwerken gesucht.
         ' SearchMelnelia hinterlässt den vollständigen Pfad der Datei oder "".
@@ -789,6 +790,8 @@ Public Class Form1
         CheckForUpdatesOnStartup = (SimpleXML.ReadElementValue(Settings_XML, "Settings/CheckForUpdatesOnStartup") = "True")
 
         ToolStripStatusLabel1.Text = ""
+        ' Bis ein Monat gewählt ist, bleiben die Buttons gesperrt
+        Enable_Buttons(False)
 
     End Sub
 

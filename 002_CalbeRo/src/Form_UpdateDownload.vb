@@ -132,6 +132,7 @@ Download_Ende:
         Me.Cursor = Cursors.WaitCursor
         While UpdateDaten_downloaden_Beendet = False
             Sleep(100)
+            My.Application.DoEvents()
         End While
         Me.Cursor = Cursors.Default
     End Sub
