@@ -23,7 +23,8 @@ export LD_LIBRARY_PATH="$PWD/stubs/lib${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
 
 if [ "$1" = test ]; then
   packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
-  xvfb-run -a mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" tests/bin/Debug/net48/Tests.dll
+  # -noappdomain: unloading the tests' AppDomain under Mono now and then hangs or crashes in libgdiplus.
+  xvfb-run -a mono "$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe" tests/bin/Debug/net48/Tests.dll -noappdomain
 elif [ -n "${DISPLAY:-}" ]; then
   mono 002_CalbeRo/src/bin/Debug/net48/CalbeRo.exe
 else

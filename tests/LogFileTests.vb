@@ -79,11 +79,18 @@ Public Class LogFileTests
             LayOutNewLogs(Run)
             Run.Start()
             Run.Choose("K1", "März 2015", "April 2015")
+            ' A ZIP left over in the settings folder from an earlier failed delete
+            File.WriteAllText(Run.Folder & "/config/CalbeRo/MelneliaLog_K1.zip", "alt")
 
             Run.Main.Button_Zip.PerformClick()
 
             Assert.Equal({"LogX/2015/D2015-03-01.log", "LogX/2015/D2015-03-02.log", "LogX/2015/D2015-04-01.log", "info.txt", "setup.xml"},
                          TestRun.ZipEntries(Run.Folder & "/Desktop/MelneliaLog_K1.zip"))
+
+            ' Without a desktop folder the copy fails, and the user is told so.
+            Directory.Delete(Run.Folder & "/Desktop", True)
+            Run.Main.Button_Zip.PerformClick()
+            Assert.StartsWith("Es ist ein Fehler aufgetreten!", Run.Dialogs.Last())
         End Using
     End Sub
 

@@ -34,6 +34,20 @@ Public Class SimpleXMLTests
     End Sub
 
     <Fact>
+    Public Sub SetAndRemove_TakeALeadingSlashAndMissingParents()
+        Dim Document As XmlDocument = XML.NewDocument("Root")
+        XML.SetElementValue(Document, "1", "/Root/Neu/Wert")
+        Assert.Equal("1", XML.ReadElementValue(Document, "Root/Neu/Wert"))
+
+        ' Under a missing parent there is nothing to remove.
+        XML.RemoveNode(Document, "Root/Fehlt/Wert")
+        Assert.Equal({"Neu"}, ChildNames(Document, "Root"))
+
+        XML.RemoveNode(Document, "/Root/Neu/Wert")
+        Assert.Empty(ChildNames(Document, "Root/Neu"))
+    End Sub
+
+    <Fact>
     Public Sub LoadDocument_GivesNothingForMissingOrMalformedFile()
         Assert.Null(XML.LoadDocument(XMLFile))
         File.WriteAllText(XMLFile, "<Root><Offen></Root>")

@@ -39,16 +39,30 @@ Public Class StartupTests
             Run.Files("Andere/Infosol/Kunde_C/setup.xml")
             Run.Start()
             Dim Options As Form_Options = Nothing
+            Dim AfterBrowserCancel As String = Nothing
             Run.OnDialog = Sub(Dialog)
+                               If TypeOf Dialog IsNot Form_Options Then
+                                   ' The folder browser
+                                   Dialog.DialogResult = DialogResult.Cancel
+                                   Exit Sub
+                               End If
                                Options = DirectCast(Dialog, Form_Options)
                                Options.CheckBox_MelneliaDataDir_Auto.Checked = False
-                               Options.TextBox_MelneliaDataDir.Text = Run.DataDir & "/Andere"
-                               Options.CheckBox_Updatecheck.Checked = True
-                               Options.OK_Button.PerformClick()
+                               Options.TextBox_MelneliaDataDir.Text = ""
+                               Options.BeginInvoke(Sub()
+                                                       Options.Button_SearchMelneliaDataDir.PerformClick()
+                                                       AfterBrowserCancel = Options.TextBox_MelneliaDataDir.Text
+                                                       Options.TextBox_MelneliaDataDir.Text = Run.DataDir & "/Andere"
+                                                       Options.CheckBox_Updatecheck.Checked = True
+                                                       Options.OK_Button.PerformClick()
+                                                   End Sub)
                            End Sub
 
             Run.Main.OptionenToolStripMenuItem.PerformClick()
 
+            ' Cancel in the folder browser leaves the path as it was, not its start folder.
+            Assert.Equal("", AfterBrowserCancel)
+            Assert.Equal(2, Run.Dialogs.Count)
             Assert.True(Options.MelneliaDirChanged)
             Assert.Equal("False", Run.ReadSetting("MelneliaDataDir_Auto"))
             Assert.Equal(Run.DataDir & "/Andere", Run.ReadSetting("MelneliaDataDir"))

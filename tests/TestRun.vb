@@ -91,7 +91,7 @@ Friend Class TestRun
 
     ''' <summary>A path in the repository, found upwards from the test assembly.</summary>
     Friend Shared Function Repository(Relative As String) As String
-        Dim Dir As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim Dir As String = Path.GetDirectoryName(New Uri(GetType(TestRun).Assembly.CodeBase).LocalPath)
         While Not Directory.Exists(Path.Combine(Dir, "stubs"))
             Dir = Path.GetDirectoryName(Dir.TrimEnd("/"c))
         End While

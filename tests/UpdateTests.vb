@@ -79,32 +79,85 @@ Public Class UpdateTests
 
     <Fact>
     Public Sub Download_SavesTheServedSetupByteForByte()
-        Dim Download As New Form_UpdateDownload With {.SetupURL = Url("CalbeRo-Setup.exe")}
-
-        Assert.Equal(DialogResult.OK, Download.ShowDialog())
-        Assert.Equal(File.ReadAllBytes(Served & "/CalbeRo-Setup.exe"), File.ReadAllBytes(TempSetupFile))
+        Using Run As New TestRun
+            Assert.Equal(DialogResult.OK, Download(Run, Url("CalbeRo-Setup.exe")))
+            Assert.Equal(File.ReadAllBytes(Served & "/CalbeRo-Setup.exe"), File.ReadAllBytes(TempSetupFile))
+        End Using
     End Sub
 
-    <Fact>
-    Public Sub CancelDuringDownload_ClosesTheDialogWithCancel()
-        ' A server of the test's own sends 400 KB in 4 KB steps every 0.2 s, so "Abbrechen" comes mid-download.
-        Dim Slow As New TcpListener(Net.IPAddress.Loopback, 0)
-        Slow.Start()
+    ''' <summary>
+    ''' A server of the test's own for one download: the header, then Parts times 4 KB, Pause ms apart, then it closes.
+    ''' </summary>
+    Private Shared Function OwnServer(Header As String, Parts As Integer, Pause As Integer) As String
+        Dim Listener As New TcpListener(Net.IPAddress.Loopback, 0)
+        Listener.Start()
         Dim Sender As New Threading.Thread(Sub()
                                                Try
-                                                   Using Client As TcpClient = Slow.AcceptTcpClient(), Stream As NetworkStream = Client.GetStream()
-                                                       Dim Header As Byte() = Text.Encoding.ASCII.GetBytes("HTTP/1.0 200 OK" & vbCrLf & "Content-Length: 409600" & vbCrLf & vbCrLf)
-                                                       Stream.Write(Header, 0, Header.Length)
-                                                       For Part As Integer = 1 To 100
+                                                   Using Client As TcpClient = Listener.AcceptTcpClient(), Stream As NetworkStream = Client.GetStream()
+                                                       Stream.Read(New Byte(4095) {}, 0, 4096)
+                                                       Dim Bytes As Byte() = Text.Encoding.ASCII.GetBytes(Header & vbCrLf & vbCrLf)
+                                                       Stream.Write(Bytes, 0, Bytes.Length)
+                                                       For Part As Integer = 1 To Parts
                                                            Stream.Write(New Byte(4095) {}, 0, 4096)
-                                                           Threading.Thread.Sleep(200)
+                                                           Threading.Thread.Sleep(Pause)
                                                        Next
                                                    End Using
                                                Catch ex As IOException
                                                End Try
+                                               Listener.Stop()
                                            End Sub) With {.IsBackground = True}
         Sender.Start()
-        Dim Download As New Form_UpdateDownload With {.SetupURL = "http://127.0.0.1:" & CType(Slow.LocalEndpoint, Net.IPEndPoint).Port & "/CalbeRo-Setup.exe"}
+        Return "http://127.0.0.1:" & CType(Listener.LocalEndpoint, Net.IPEndPoint).Port & "/CalbeRo-Setup.exe"
+    End Function
+
+    ''' <summary>Shows the download dialog; a message box beside it is answered with OK.</summary>
+    Private Shared Function Download(Run As TestRun, SetupURL As String) As DialogResult
+        Dim Dialog As New Form_UpdateDownload With {.SetupURL = SetupURL}
+        Run.OnDialog = Sub(Shown)
+                           If Shown IsNot Dialog Then Shown.DialogResult = DialogResult.OK
+                       End Sub
+        SettingsPath = Run.Folder
+        Download = Dialog.ShowDialog()
+        AnswerTheWorkersLastInvoke()
+    End Function
+
+    ''' <summary>
+    ''' The dialog's worker ends with a Me.Invoke that may come after the dialog closed; it waits
+    ''' until this thread handles messages again, and it keeps the test run from ending.
+    ''' </summary>
+    Private Shared Sub AnswerTheWorkersLastInvoke()
+        Dim Took As Stopwatch = Stopwatch.StartNew()
+        While Took.ElapsedMilliseconds < 500
+            Application.DoEvents()
+        End While
+    End Sub
+
+    <Fact>
+    Public Sub Download_OfUnknownOrLargeLength_SavesTheWholeSetup()
+        Using Run As New TestRun
+            Assert.Equal(DialogResult.OK, Download(Run, OwnServer("HTTP/1.0 200 OK", 2, 0)))
+            Assert.Equal(8192, New FileInfo(TempSetupFile).Length)
+            ' Over 21 MB, where the percentage of an Integer count overflowed
+            Assert.Equal(DialogResult.OK, Download(Run, OwnServer("HTTP/1.0 200 OK" & vbCrLf & "Content-Length: 22020096", 5376, 0)))
+            Assert.Equal(22020096, New FileInfo(TempSetupFile).Length)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Download_ThatFails_IsReportedAndGivesNoSetup()
+        Using Run As New TestRun
+            ' A file the server does not have, then one that breaks off after 8 of 400 KB
+            For Each SetupURL As String In {Url("Fehlt.exe"), OwnServer("HTTP/1.0 200 OK" & vbCrLf & "Content-Length: 409600", 2, 0)}
+                Assert.Equal(DialogResult.Cancel, Download(Run, SetupURL))
+                Assert.StartsWith("Es ist ein Fehler aufgetreten!", Run.Dialogs.Last())
+            Next
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CancelDuringDownload_ClosesTheDialogWithCancel()
+        ' 400 KB in 4 KB steps every 0.2 s, so "Abbrechen" comes mid-download.
+        Dim Download As New Form_UpdateDownload With {.SetupURL = OwnServer("HTTP/1.0 200 OK" & vbCrLf & "Content-Length: 409600", 100, 200)}
         Dim Press As New Timer With {.Interval = 50}
         AddHandler Press.Tick, Sub()
                                    If Download.ProgressBar1.Value = 0 Then Exit Sub
@@ -119,7 +172,7 @@ Public Class UpdateTests
         Assert.Equal(DialogResult.Cancel, Download.ShowDialog())
         Assert.True(Took.ElapsedMilliseconds < 10000, "Abbrechen hung for " & Took.ElapsedMilliseconds & " ms.")
         Watchdog.Dispose()
-        Slow.Stop()
+        AnswerTheWorkersLastInvoke()
     End Sub
 
     <Fact>

@@ -185,7 +185,7 @@ Public Class Functions
         Dim XMLDeclarationNew As XmlDeclaration = XML_Document.CreateXmlDeclaration("1.0", "UTF-8", Nothing)
         Dim XMLChildElmnt As XmlElement
         Dim XMLElmnt As XmlElement
-        Dim sArray As Array = NodePath.Split("/"c)
+        Dim sArray As Array = NodePath.TrimStart("/"c).Split("/"c)
         XMLChildElmnt = Nothing
         XMLElmnt = Nothing
 
@@ -193,10 +193,9 @@ Public Class Functions
 
             If Not sArray(i).Equals("") Then
 
-                ' Index 0 is always taken as the root, so NodePath must not start with a slash.
-                ' For "/root/a" the empty first part is skipped and "root" is reached with no
-                ' parent element. When a root already exists, the first segment is not compared
-                ' with its name.
+                ' Index 0 is always taken as the root; a leading slash was trimmed above, so
+                ' "/root/a" works like "root/a". A first segment that is not the existing root's
+                ' name creates nothing.
                 If i = 0 Then
                     If XML_Document.DocumentElement Is Nothing Then
                         XMLElmnt = XML_Document.CreateElement(CType(sArray(i), String))
@@ -209,6 +208,7 @@ Public Class Functions
                             'If the element node already exists then don't add a new xml declaration.
                         End Try
                     Else
+                        If XML_Document.DocumentElement.Name <> CType(sArray(i), String) Then Exit Sub
                         XMLElmnt = XML_Document.DocumentElement
                     End If
                 Else
@@ -259,7 +259,7 @@ Public Class Functions
         Dim XMLElmnt As XmlElement
         Dim XMLChildElmnt As XmlElement
         Dim XMLElmntPath As XmlElement = CType(XML_Document.SelectSingleNode(NodePath), XmlElement)
-        Dim sArray As Array = NodePath.Split("/"c)
+        Dim sArray As Array = NodePath.TrimStart("/"c).Split("/"c)
         XMLElmnt = Nothing
         XMLChildElmnt = Nothing
 
@@ -280,12 +280,14 @@ Public Class Functions
                             'If the element node already exists then don't add a new xml declaration.
                         End Try
                     Else
+                        ' A first segment that is not the root's name matches nothing to remove.
+                        If XML_Document.DocumentElement.Name <> CType(sArray(i), String) Then Exit Sub
                         XMLChildElmnt = XML_Document.DocumentElement
                     End If
                 Else
                     ' The default indexer returns the first child element with this name. If a
-                    ' parent segment is missing, XMLChildElmnt becomes Nothing and the next step
-                    ' throws out of this method, so every parent element must exist.
+                    ' parent segment is missing, there is nothing to remove.
+                    If XMLChildElmnt Is Nothing Then Exit For
                     XMLElmnt = XMLChildElmnt(CType(sArray(i), String))
                     ' Only the last segment is removed, together with its children. With a
                     ' trailing slash, such as "root/a/", the last segment is empty and nothing is

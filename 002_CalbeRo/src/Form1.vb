@@ -247,16 +247,17 @@ Public Class Form1
                 LogMonthList.Clear()
                 ListBox_Auswahl.Items.Clear()
 
-                ' An exception in either loop, such as a missing LogX folder or an unparsable
-                ' name, ends the listing silently. If it happens in the first loop, the list box
-                ' stays empty.
+                ' An exception in either loop, such as a missing LogX folder or a name shorter than
+                ' 8 characters, ends the listing silently. If it happens in the first loop, the
+                ' list box stays empty.
                 Try
 
                     For Each LogFileCurrent In Directory.GetFiles(KundenDir & "\LogX", "D*.log", SearchOption.AllDirectories)
                         ' The character after the leading "D" starts the "yyyy-mm" part. Parsing
                         ' those 7 characters gives the first day of that month, so all files of
                         ' one month map to the same value.
-                        LogMonthCurrent = DateTime.Parse(IO.Path.GetFileName(LogFileCurrent).Substring(1, 7))   '"****-**"
+                        ' Other files starting with "D", whose 7 characters are no date, are skipped.
+                        If Not DateTime.TryParse(IO.Path.GetFileName(LogFileCurrent).Substring(1, 7), LogMonthCurrent) Then Continue For   '"****-**"
                         ' Several files can belong to one month; only one entry per month is kept.
                         If Not LogMonthList.Contains(LogMonthCurrent) Then LogMonthList.Add(LogMonthCurrent)
 
@@ -453,8 +454,9 @@ Public Class Form1
             ' kopiertes Verzeichnis als ZIP-Datei zippen
             ToolStripStatusLabel1.Text = "Erstelle ZIP-Datei (komprimieren)..."
             My.Application.DoEvents()
-            ' CreateFromDirectory throws if ZipFilePath already exists. Both buttons therefore
-            ' delete the ZIP after use.
+            ' CreateFromDirectory throws if ZipFilePath already exists. Both buttons delete the ZIP
+            ' after use; one left from an earlier failed delete is removed here.
+            If File.Exists(ZipFilePath) Then File.Delete(ZipFilePath)
             ZipFile.CreateFromDirectory(SettingsPath & "\LogFiles", ZipFilePath)
 
             ' Nie mehr benötigtes kopiertes Verzeichnis löschen
@@ -562,6 +564,7 @@ Public Class Form1
             ' kopiertes Verzeichnis als ZIP-Datei zippen
             ToolStripStatusLabel1.Text = "Erstelle ZIP-Datei (komprimieren)..."
             My.Application.DoEvents()
+            If File.Exists(ZipFilePath) Then File.Delete(ZipFilePath)
             ZipFile.CreateFromDirectory(SettingsPath & "\LogFiles", ZipFilePath)
 
             ' Nie mehr benötigtes kopiertes Verzeichnis löschen
@@ -879,6 +882,10 @@ Public Class Form1
                 ' Lösche ZIP-Datei aus temporärem Verzeichnis
                 File.Delete(ZipFileName)
             Catch ex As Exception
+                ' Ohne Kopie auf dem Desktop keine Erfolgsmeldung
+                ToolStripStatusLabel1.Text = ""
+                ErrorHandling(NameOf(Button_Zip_Click), ex, "")
+                Exit Sub
             End Try
             ToolStripStatusLabel1.Text = ""
             MsgBox("Die Daten wurden unter dem Namen """ & ZipFileName.Substring(ZipFileName.LastIndexOf("\") + 1) & """ auf dem Desktop abgelegt.", MsgBoxStyle.Information, Text)

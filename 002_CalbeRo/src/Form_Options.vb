@@ -71,8 +71,8 @@ Public Class Form_Options
         End If
         FolderBrowserDialog1.Description = "Melnelia-Datenpfad suchen..."
         FolderBrowserDialog1.ShowNewFolderButton = False
-        FolderBrowserDialog1.ShowDialog()
-        If IO.Directory.Exists(FolderBrowserDialog1.SelectedPath) Then
+        ' On cancel SelectedPath still holds the preset start folder, so the text box keeps its value.
+        If FolderBrowserDialog1.ShowDialog() = DialogResult.OK AndAlso IO.Directory.Exists(FolderBrowserDialog1.SelectedPath) Then
             TextBox_MelneliaDataDir.Text = FolderBrowserDialog1.SelectedPath
         End If
     End Sub

@@ -65,12 +65,14 @@ Public Class Form_UpdateDownload
         Dim BytesRead As Integer
         Dim totalBytesRead As Integer = 0, percentProgress As Integer = 0
         Dim data(4095) As Byte
-        Dim BytesGelesen As Integer = 0
+        Dim BytesGelesen As Long = 0
         Dim ProzentFertig As Short = 0
     Dim s As FileStream = Nothing
 
     If Cancel_UpdateDownload = False Then
 
+    ' A failed request or read is reported, and the dialog then closes without a setup to start.
+    Try
     Dim request As HttpWebRequest = WebRequest.Create(New Uri(SetupURL))
     request.AllowAutoRedirect = True
     request.CookieContainer = New CookieContainer
@@ -103,7 +105,8 @@ Public Class Form_UpdateDownload
       BytesRead = response.GetResponseStream.Read(data, 0, 4096)
 
       BytesGelesen = BytesGelesen + BytesRead
-      ProzentFertig = BytesGelesen * 100 / FileLen
+      ' Without a Content-Length (-1) the progress stays at 0.
+      If FileLen > 0 Then ProzentFertig = BytesGelesen * 100 / FileLen
       Me.Invoke(New Progressbar_SetValue_Delegate(AddressOf Progressbar_SetValue), New Object() {ProgressBar1, ProzentFertig})
       Me.Invoke(New FormControl_SetText_Delegate(AddressOf FormControl_SetText), New Object() {Label_Info, "Download der neuen Version..." & CStr(ProzentFertig) & "%"})
             If BytesRead = 0 Then
@@ -111,6 +114,13 @@ Public Class Form_UpdateDownload
             End If
             s.Write(data, 0, BytesRead)
         Loop
+    ' A connection closed before the end gives no error under Mono; the data just ends early.
+    If FileLen > 0 AndAlso BytesGelesen < FileLen Then Throw New IOException("Die Verbindung zum Server wurde vor dem Ende des Downloads getrennt.")
+    Catch ex As Exception
+      ' The message box is shown by the form's own thread.
+      Me.Invoke(New Action(Sub() ErrorHandling(NameOf(Update_downloaden), ex, "")))
+      Cancel_UpdateDownload = True
+    End Try
 
     End If
 Download_Ende:

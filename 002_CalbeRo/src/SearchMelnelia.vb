@@ -22,6 +22,9 @@ Public Class SearchMelnelia
 
     Private Sub SearchMelnelia_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         CancelFindFile = False
+        ' Cleared first, so a cancel that closes the dialog before the worker stores "" leaves no
+        ' older value for the caller.
+        MelneliaDir = ""
         FileToFind = "melnelia.exe"
         Dim FindFileThread As New Threading.Thread(AddressOf FindFile)
         FindFileThread.Start()
