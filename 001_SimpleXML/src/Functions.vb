@@ -54,7 +54,6 @@ Public Class Functions
         Dim XMLNodeNew As XmlNode                       'XmlNode object
         Dim XMLNodeListNew As XmlNodeList               'XmlNodeList object
         Dim sNodePathNew As String                      'The new node path variable.
-        Dim sReturnValue As String = ""
 
         ' The leading "/" makes the path absolute from the document, Replace collapses the doubled
         ' slash, and TrimEnd drops a trailing one. "root/a/" becomes "//root/a/", then "/root/a/",
@@ -69,7 +68,6 @@ Public Class Functions
             ' "*" selects element children only, leaving out text and comment nodes.
             XMLNodeListNew = XMLNodeNew.SelectNodes("*")
             GetChildNodes = XMLNodeListNew
-            sReturnValue &= XMLNodeNew.InnerText
         End If
 
     End Function
@@ -185,11 +183,11 @@ Public Class Functions
         Dim XMLDeclarationNew As XmlDeclaration = XML_Document.CreateXmlDeclaration("1.0", "UTF-8", Nothing)
         Dim XMLChildElmnt As XmlElement
         Dim XMLElmnt As XmlElement
-        Dim sArray As Array = NodePath.TrimStart("/"c).Split("/"c)
+        Dim sArray As String() = NodePath.TrimStart("/"c).Split("/"c)
         XMLChildElmnt = Nothing
         XMLElmnt = Nothing
 
-        For i As Int16 = 0 To CInt(sArray.Length - 1)
+        For i As Integer = 0 To sArray.Length - 1
 
             If Not sArray(i).Equals("") Then
 
@@ -198,7 +196,7 @@ Public Class Functions
                 ' name creates nothing.
                 If i = 0 Then
                     If XML_Document.DocumentElement Is Nothing Then
-                        XMLElmnt = XML_Document.CreateElement(CType(sArray(i), String))
+                        XMLElmnt = XML_Document.CreateElement(sArray(i))
                         XML_Document.AppendChild(XMLElmnt)
                         Try
                             ' The root is appended first, so the declaration is inserted before it
@@ -208,7 +206,7 @@ Public Class Functions
                             'If the element node already exists then don't add a new xml declaration.
                         End Try
                     Else
-                        If XML_Document.DocumentElement.Name <> CType(sArray(i), String) Then Exit Sub
+                        If XML_Document.DocumentElement.Name <> sArray(i) Then Exit Sub
                         XMLElmnt = XML_Document.DocumentElement
                     End If
                 Else
@@ -216,10 +214,10 @@ Public Class Functions
                     ' This reuses the first existing child with this name, so only missing
                     ' elements are created. For "root/a/b" on a document holding root/a, only b is
                     ' appended.
-                    XMLChildElmnt = XMLElmnt(CType(sArray(i), String))
+                    XMLChildElmnt = XMLElmnt(sArray(i))
 
                     If XMLChildElmnt Is Nothing Then
-                        XMLChildElmnt = XML_Document.CreateElement(CType(sArray(i), String))
+                        XMLChildElmnt = XML_Document.CreateElement(sArray(i))
                         XMLElmnt.AppendChild(XMLChildElmnt)
                     End If
 
@@ -259,12 +257,12 @@ Public Class Functions
         Dim XMLElmnt As XmlElement
         Dim XMLChildElmnt As XmlElement
         Dim XMLElmntPath As XmlElement = CType(XML_Document.SelectSingleNode(NodePath), XmlElement)
-        Dim sArray As Array = NodePath.TrimStart("/"c).Split("/"c)
+        Dim sArray As String() = NodePath.TrimStart("/"c).Split("/"c)
         XMLElmnt = Nothing
         XMLChildElmnt = Nothing
 
         'Loops through the array and removes the node together with its children.
-        For i As Int16 = 0 To CInt(sArray.Length - 1)
+        For i As Integer = 0 To sArray.Length - 1
 
             If Not sArray(i).Equals("") Then
 
@@ -272,7 +270,7 @@ Public Class Functions
                     ' On a document without a root, this creates a root named after the first
                     ' segment, plus an XML declaration.
                     If XML_Document.DocumentElement Is Nothing Then
-                        XMLChildElmnt = XML_Document.CreateElement(CType(sArray(i), String))
+                        XMLChildElmnt = XML_Document.CreateElement(sArray(i))
                         XML_Document.AppendChild(XMLChildElmnt)
                         Try
                             XML_Document.InsertBefore(XMLDeclarationNew, XML_Document.DocumentElement)
@@ -281,14 +279,14 @@ Public Class Functions
                         End Try
                     Else
                         ' A first segment that is not the root's name matches nothing to remove.
-                        If XML_Document.DocumentElement.Name <> CType(sArray(i), String) Then Exit Sub
+                        If XML_Document.DocumentElement.Name <> sArray(i) Then Exit Sub
                         XMLChildElmnt = XML_Document.DocumentElement
                     End If
                 Else
                     ' The default indexer returns the first child element with this name. If a
                     ' parent segment is missing, there is nothing to remove.
                     If XMLChildElmnt Is Nothing Then Exit For
-                    XMLElmnt = XMLChildElmnt(CType(sArray(i), String))
+                    XMLElmnt = XMLChildElmnt(sArray(i))
                     ' Only the last segment is removed, together with its children. With a
                     ' trailing slash, such as "root/a/", the last segment is empty and nothing is
                     ' removed. A one-segment path never removes the root.
