@@ -175,7 +175,7 @@ Public Class Form1
     Private Sub GetLogFiles_bis_V2_5(Kunde As String)
 
         Dim LogDirectoriesCurrent As String
-        Dim AllLogFiles As String
+        Dim LogFileCurrent As String
         Dim LogFile As String
 
 
@@ -205,8 +205,8 @@ Public Class Form1
                     Try
                         ' An unreadable directory is skipped; the other directories are still
                         ' listed.
-                        For Each AllLogFiles In Directory.GetFiles(LogDirectoriesCurrent, "Y*.log", SearchOption.TopDirectoryOnly)
-                            LogFile = IO.Path.GetFileName(AllLogFiles) & "   (" & GetMonthYear(IO.Path.GetFileName(AllLogFiles)) & ")"
+                        For Each LogFileCurrent In Directory.GetFiles(LogDirectoriesCurrent, "Y*.log", SearchOption.TopDirectoryOnly)
+                            LogFile = IO.Path.GetFileName(LogFileCurrent) & "   (" & GetMonthYear(IO.Path.GetFileName(LogFileCurrent)) & ")"
                             ' The same file name in several log directories is listed once.
                             ' MakeZIP_bis_V2_5 then copies it from every directory that holds it.
                             If Not ListBox_Auswahl.Items.Contains(LogFile) Then ListBox_Auswahl.Items.Add(LogFile)
@@ -362,7 +362,6 @@ Public Class Form1
         Dim ZipFilePath As String = ""
 
         Dim LogDirectoriesCurrent As String
-        Dim LogFile As String
         Dim ListBoxEntry As String
         Dim UserSelection As String
 
@@ -445,10 +444,10 @@ Public Class Form1
             Next
 
             ' Lösche alle nicht benötigten Directories
-            For Each LogFile In LogDirectoriesList
+            For Each LogDirectoriesCurrent In LogDirectoriesList
                 ' Mirrored directories that received no selected file are removed so the ZIP
                 ' contains only directories with data.
-                If My.Computer.FileSystem.GetFiles(SettingsPath & "\LogFiles\" & IO.Path.GetFileName(LogFile)).Count = 0 Then Directory.Delete(SettingsPath & "\LogFiles\" & IO.Path.GetFileName(LogFile), True)
+                If My.Computer.FileSystem.GetFiles(SettingsPath & "\LogFiles\" & IO.Path.GetFileName(LogDirectoriesCurrent)).Count = 0 Then Directory.Delete(SettingsPath & "\LogFiles\" & IO.Path.GetFileName(LogDirectoriesCurrent), True)
             Next
 
             ' kopiertes Verzeichnis als ZIP-Datei zippen
@@ -591,7 +590,7 @@ Public Class Form1
     ''' <param name="Attachement">ZIP-Datei mit Pfad</param>
     Private Sub MailZIP(Attachement As String)
 
-        Dim TextFiles As New List(Of String)
+        Dim Attachments As New List(Of String)
         Dim ErrorCode As Integer
         Dim MailMsg As New MapiMessage
 
@@ -630,10 +629,10 @@ Public Class Form1
 
         End If
 
-        TextFiles.Add(Attachement)
+        Attachments.Add(Attachement)
         ' fileCount is passed ByRef into MailMsg.fileCount, so MAPI receives the count that
         ' matches the allocated descriptors.
-        MailMsg.files = GetAttachments(TextFiles, MailMsg.fileCount)
+        MailMsg.files = GetAttachments(Attachments, MailMsg.fileCount)
 
         ' The flag value 11 is MAPI_LOGON_UI (1) + MAPI_NEW_SESSION (2) + MAPI_DIALOG (8). The
         ' mail client therefore opens its own compose window, where the user enters the recipient,
@@ -644,7 +643,7 @@ Public Class Form1
         ' through GetLastError.
         If ErrorCode > 1 Then ErrorHandling(NameOf(MailZIP), Nothing, "MAPI-Error: " & GetLastError(ErrorCode))
 
-        Cleanup(TextFiles, MailMsg)
+        Cleanup(Attachments, MailMsg)
 
     End Sub
 
@@ -963,7 +962,7 @@ Public Class Form1
         Public name As String
         Public address As String
         Public eIDSize As Integer
-        Public enTryID As IntPtr
+        Public entryID As IntPtr
     End Class
 
 #End Region  ' MAPI-Strukturen

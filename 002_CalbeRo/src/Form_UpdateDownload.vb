@@ -147,7 +147,7 @@ Download_Ende:
         Me.Cursor = Cursors.Default
     End Sub
 
-  Private Sub Form_LogDownload_Load(sender As Object, e As EventArgs) Handles Me.Load
+  Private Sub Form_UpdateDownload_Load(sender As Object, e As EventArgs) Handles Me.Load
     Label_Info.Text = "Download der neuen Version..."
     Me.Text = Form1.Text & " - Updates"
     ProgressBar1.Value = 0

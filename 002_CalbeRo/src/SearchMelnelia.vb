@@ -56,10 +56,10 @@ Public Class SearchMelnelia
             ' This runs on the worker thread, so the label may only be changed through Invoke on
             ' its owning thread.
             Label1.Invoke(New Update_TextBox_Delegate(AddressOf Update_TextBox), Label1, Directory)
-            For Each FundDirectory As String In IO.Directory.GetFiles(Directory, FileName, IO.SearchOption.TopDirectoryOnly)
+            For Each FundFile As String In IO.Directory.GetFiles(Directory, FileName, IO.SearchOption.TopDirectoryOnly)
                 If CancelFindFile = True Then Return ""
                 Try
-                    Dim MyFileInfo As New FileInfo(FundDirectory)
+                    Dim MyFileInfo As New FileInfo(FundFile)
                     ' FileName is compared with the lowercased file name, so it must be passed in
                     ' lowercase.
                     If IO.Path.GetFileName(MyFileInfo.FullName).ToLower = FileName Then Return MyFileInfo.FullName
@@ -83,7 +83,7 @@ Public Class SearchMelnelia
         Me.Close()
     End Sub
 
-    Private Sub Form1_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
+    Private Sub SearchMelnelia_FormClosing(sender As Object, e As FormClosingEventArgs) Handles MyBase.FormClosing
         ' The worker checks this flag between entries and returns "", which FindFile then stores
         ' in MelneliaDir.
         CancelFindFile = True
