@@ -291,9 +291,9 @@ Public Class Form1
 
 
     ''' <summary>
-    ''' No return type is declared, so the result is Object.
+    ''' Returns the month name and year of a log file name, such as "März 2015".
     ''' </summary>
-    Private Function GetMonthYear(LogFile As String)
+    Private Function GetMonthYear(LogFile As String) As String
         ' File names are "Y" + 4-digit year + 2-digit month. Any other month part gives "", and
         ' the entry then ends in "   ()".
         Select Case LogFile.Substring(5, 2)

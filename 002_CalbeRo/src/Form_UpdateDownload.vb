@@ -63,7 +63,6 @@ Public Class Form_UpdateDownload
 
         Dim response As HttpWebResponse = Nothing
         Dim BytesRead As Integer
-        Dim totalBytesRead As Integer = 0, percentProgress As Integer = 0
         Dim data(4095) As Byte
         Dim BytesGelesen As Long = 0
         Dim ProzentFertig As Short = 0
